@@ -29,7 +29,7 @@ Public Class Form_Pusta
     Private Sub Pokaz_Opcje()
         RemoveHandler DGV_Opcje.CellValueChanged, AddressOf Zapisz_Opcje
         DGV_Opcje.Rows.Clear()
-        For Each p In MyApp_Par_Dodatkowe.OrderBy(Function(x) x.Grupa)
+        For Each p In MyApp_Par_Dodatkowe.GroupBy(Function(x) x.Grupa).SelectMany(Function(g) g)
             DGV_Opcje.Rows.Add(p.Grupa, p.Nazwa, Rejestr_Odczytaj(p.Nazwa, False))
         Next
         AddHandler DGV_Opcje.CellValueChanged, AddressOf Zapisz_Opcje
