@@ -26,6 +26,7 @@ Public Class Form_Pusta
         Controls.AddRange({_Form_Opcje, SS_Gorny, SS_Dolny})
     End Sub
 
+    ''' <summary>Mono raises CellValueChanged for Rows.Add too, so saving is off while the list fills.</summary>
     Private Sub Pokaz_Opcje()
         RemoveHandler DGV_Opcje.CellValueChanged, AddressOf Zapisz_Opcje
         DGV_Opcje.Rows.Clear()

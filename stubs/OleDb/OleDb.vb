@@ -81,10 +81,11 @@ Namespace Global.System.Data.OleDb
             ' Each group: its GROUP BY values, then the selected values, the sums added up.
             Dim grupy As New Dictionary(Of String, Object())
             For Each w In wiersze.Skip(1)
-                Dim k = String.Join(vbNullChar, klucz.Select(Function(i) w(i)))
+                Dim wartosci = klucz.Select(Function(i) w(i)).ToArray()
+                Dim k = String.Join(vbNullChar, wartosci)
                 Dim g As Object() = Nothing
                 If Not grupy.TryGetValue(k, g) Then
-                    g = klucz.Select(Function(i) w(i)).Concat(kolumny.Select(Function(i, j) If(pola(j).Groups(1).Success, 0.0, w(i)))).ToArray()
+                    g = wartosci.Concat(kolumny.Select(Function(i, j) If(pola(j).Groups(1).Success, 0.0, w(i)))).ToArray()
                     grupy(k) = g
                 End If
                 For j = 0 To pola.Length - 1
