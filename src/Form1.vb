@@ -137,11 +137,14 @@ Public Class Form1
                 dbConn.Open()
                 Dim dbCmd As New OleDbCommand(Zapytanie, dbConn)
                 Dim Adapter As New OleDbDataAdapter(dbCmd)
-                Adapter.Fill(_DataTable)
-                Adapter.Dispose()
-                dbCmd.Dispose()
-                dbConn.Close()
-                dbConn.Dispose()
+                Try
+                    Adapter.Fill(_DataTable)
+                Finally
+                    Adapter.Dispose()
+                    dbCmd.Dispose()
+                    dbConn.Close()
+                    dbConn.Dispose()
+                End Try
 
                 oo()
 

@@ -42,6 +42,8 @@ Public Class TestyOdczyt
         End Try
         Assert.Equal("Rozpocznij import", f.Button_Zapisz.Text)
         Assert.False(f.Button_Zapisz.Enabled)
+        ' The failed read leaves the workbook free for others to write.
+        IO.File.Open(IO.Path.Combine(Dane, "faktury.xlsx"), IO.FileMode.Open, IO.FileAccess.ReadWrite).Dispose()
     End Sub
 
 End Class

@@ -1,6 +1,7 @@
 ' Stand-in for the Excel OLE DB provider, which Mono does not implement: compiled into the program
 ' where the OS is not Windows. It reads the workbook with ExcelDataReader (XLSX and XLS; the first row
-' holds the column names) and runs the grouped SELECT that Form1.Wczytaj_PLIK_xls builds.
+' holds the column names) and runs the grouped SELECT that Form1.Wczytaj_PLIK_xls builds. Like the provider,
+' an open connection keeps the workbook open, so others may only read it until Close.
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports ExcelDataReader
@@ -11,13 +12,15 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly Plik As String
         ''' <summary>Each sheet as [name$], its rows as arrays of values.</summary>
         Friend ReadOnly Arkusze As New Dictionary(Of String, List(Of Object()))(StringComparer.OrdinalIgnoreCase)
+        Private Strumien As Stream
 
         Public Sub New(conString As String)
             Plik = New Common.DbConnectionStringBuilder With {.ConnectionString = conString}("Data Source")
         End Sub
 
         Public Sub Open()
-            Using s = File.OpenRead(Plik), r = ExcelReaderFactory.CreateReader(s)
+            Strumien = File.OpenRead(Plik)
+            Using r = ExcelReaderFactory.CreateReader(Strumien, New ExcelReaderConfiguration With {.LeaveOpen = True})
                 Do
                     Dim wiersze As New List(Of Object())
                     While r.Read()
@@ -34,6 +37,7 @@ Namespace Global.System.Data.OleDb
 
         Public Sub Close()
             Arkusze.Clear()
+            If Strumien IsNot Nothing Then Strumien.Dispose()
         End Sub
 
         Public Sub Dispose()
