@@ -1,7 +1,8 @@
 ' Stand-in for the Excel OLE DB provider, which Mono does not implement: compiled into the program
 ' where the OS is not Windows. It reads the workbook with ExcelDataReader (XLSX and XLS; the first row
 ' holds the column names) and runs the grouped SELECT that Form1.Wczytaj_PLIK_xls builds. Like the provider,
-' an open connection keeps the workbook open, so others may only read it until Close.
+' an open connection keeps the workbook open, so others may only read it until Close; a failed Open
+' releases it.
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports ExcelDataReader
@@ -20,19 +21,24 @@ Namespace Global.System.Data.OleDb
 
         Public Sub Open()
             Strumien = File.OpenRead(Plik)
-            Using r = ExcelReaderFactory.CreateReader(Strumien, New ExcelReaderConfiguration With {.LeaveOpen = True})
-                Do
-                    Dim wiersze As New List(Of Object())
-                    While r.Read()
-                        Dim w(r.FieldCount - 1) As Object
-                        For i = 0 To w.Length - 1
-                            w(i) = r.GetValue(i)
-                        Next
-                        wiersze.Add(w)
-                    End While
-                    Arkusze(r.Name & "$") = wiersze
-                Loop While r.NextResult()
-            End Using
+            Try
+                Using r = ExcelReaderFactory.CreateReader(Strumien, New ExcelReaderConfiguration With {.LeaveOpen = True})
+                    Do
+                        Dim wiersze As New List(Of Object())
+                        While r.Read()
+                            Dim w(r.FieldCount - 1) As Object
+                            For i = 0 To w.Length - 1
+                                w(i) = r.GetValue(i)
+                            Next
+                            wiersze.Add(w)
+                        End While
+                        Arkusze(r.Name & "$") = wiersze
+                    Loop While r.NextResult()
+                End Using
+            Catch
+                Close()
+                Throw
+            End Try
         End Sub
 
         Public Sub Close()
