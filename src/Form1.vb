@@ -146,7 +146,7 @@ Public Class Form1
                     dbConn.Dispose()
                 End Try
 
-                oo()
+                Przetworz_Zdarzenia()
 
 
                 Button_Zapisz.Text = "Rozpocznij import, liczba pozycji dokumentów: " & _DataTable.Rows.Count

@@ -35,7 +35,7 @@ Module Module_OPT
     ''' <summary>
     ''' Lets the window process its pending events.
     ''' </summary>
-    Public Sub oo()
+    Public Sub Przetworz_Zdarzenia()
         My.Application.DoEvents()
     End Sub
 

@@ -162,7 +162,7 @@ Module Module_OPT1
                                     Vat.NipE = Kontrahent.NipE
 
                                     Vat.FormaPlatnosci = JK_OPT_Sesja.CreateObject("CDN.FormyPlatnosci").Item("FPl_Nazwa='przelew'")
-                                    oo()
+                                    Przetworz_Zdarzenia()
 
                                 End If
 
