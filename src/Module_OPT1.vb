@@ -76,7 +76,7 @@ Module Module_OPT1
 
             Dim ID_Kategorii_Domyslnej As Integer = 0
 
-            Dim bl As Boolean = True
+            Dim bez_bledu As Boolean = True
 
             Try
                 JK_OPT_Sesja = JK_OPT_Login.CreateSession
@@ -105,8 +105,8 @@ Module Module_OPT1
                                 If NrDokumentu <> (row("#K1") & "").ToString.Trim Then
 
                                     ' The previous document is saved only if the last row
-                                    ' processed before this boundary set bl to True.
-                                    If bl = True Then
+                                    ' processed before this boundary set bez_bledu to True.
+                                    If bez_bledu = True Then
                                         If NrDokumentu <> "" Then
 
                                             Try
@@ -242,12 +242,12 @@ Module Module_OPT1
 
                                 End If
 
-                                bl = True
+                                bez_bledu = True
 
                             Catch ex As Exception
                                 ' A failed row is reported and its document can still continue.
-                                ' The next successful row sets bl back to True.
-                                bl = False
+                                ' The next successful row sets bez_bledu back to True.
+                                bez_bledu = False
 
                                 If IsNothing(ex.InnerException) = False Then
                                     Form_Status_Dodaj_Opis("#CBłąd generowania zapisu VAT! " & vbNewLine & ex.Message & vbNewLine & ex.InnerException.Message, False, "", False, False)
@@ -261,8 +261,8 @@ Module Module_OPT1
 
                             Form_Status_Dodaj_Opis("#CNie ustawiono kontrahenta w konfiguracji! Przerywam import!", False, "", False, False)
 
-                            bl = False
-                            ' This exits on the first row, and since bl is False nothing is saved.
+                            bez_bledu = False
+                            ' This exits on the first row, and since bez_bledu is False nothing is saved.
                             Exit For
 
                         End If
@@ -271,7 +271,7 @@ Module Module_OPT1
 
                     ' The last document has no following boundary, so it is checked and saved
                     ' here.
-                    If bl = True Then
+                    If bez_bledu = True Then
 
                         Try
 
