@@ -100,7 +100,6 @@ Public Class Form1
         If OpenFileDialog1.FileName <> "*.xls" And OpenFileDialog1.FileName <> "*.xlsx" Then
             JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
             Try
-                Dim Filename As String = OpenFileDialog1.FileName
                 _DataTable = New DataTable
                 ' HDR=Yes takes the first sheet row as column names, which the configured names
                 ' must match. IMEX=1 reads mixed-type columns as text.

@@ -139,7 +139,7 @@ Module Module_OPT1
 
                                     Kontrahent = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_Kod = '" & k0.Trim.Replace("'", "''") & "' ")
 
-                                    Vat = CType(JK_OPT_Sesja.CreateObject("CDN.RejestryVat").AddNew(), CDNRVAT.VAT)
+                                    Vat = JK_OPT_Sesja.CreateObject("CDN.RejestryVat").AddNew()
 
                                     Vat.Dokument = row("#K1")
                                     Vat.JPK_FA = 1
